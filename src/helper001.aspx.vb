@@ -62,6 +62,8 @@ Partial Class _dev_helper001
             .Text = "SplashScreen"
         End With
 
+        XmlEditor()
+
     End Sub
 
     Private Sub XmlEditor()
@@ -110,7 +112,7 @@ Partial Class _dev_helper001
 
     End Sub
 
-    Private Sub ReadXML()
+    Public Shared Sub ReadXML()
 
         Dim libP As AutoprovLibs.v2.libParams = AutoprovLibs.v2.libParams.GetParams("8be856dbc5644cffb46724c78a3f6ac4")
         Dim doc As XmlDocument = New XmlDocument

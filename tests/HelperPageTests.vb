@@ -8,7 +8,8 @@ Imports Xunit
 ' Talks HTTP to the site that "site.sh test" starts.
 Public Class HelperPageTests
 
-    Private Const PageUrl As String = "http://127.0.0.1:8080/_dev/helper001.aspx"
+    Private Const Site As String = "http://127.0.0.1:8080"
+    Private Const PageUrl As String = Site & "/_dev/helper001.aspx"
     Private Shared ReadOnly Client As New HttpClient()
 
     ' The boxes as a browser posts them, edited, PrevMachineID left empty.
@@ -60,6 +61,17 @@ Public Class HelperPageTests
             {"PartnerID", "12940"}, {"LCID", "1033"}, {"MachineID", "c47c4e8b-58be-46f4-b6f0-8714da4c5e52-5e91db766d9f28c1c397e025a2b5048b00000000000000000000000000000000"},
             {"PrevMachineID", ""}, {"CustomerNumber", ""}, {"LicenseKey", ""}}, shown)
         Assert.Contains("name=""cbox_doNotEncryptResponse"" checked=""checked""", page)
+
+        ' The head holds jQuery before Kendo, Kendo's styles and the tree's script, and the files are there.
+        Dim head As String = Regex.Match(page, "<head>.*</head>", RegexOptions.Singleline).Value
+        Assert.Contains("<script src=""/scripts/jquery.js""></script><script src=""/scripts/kendo.all.min.js""></script>" &
+                        "<link href=""/shared/kendo/kendo.common.min.css"" rel=""stylesheet"" />" &
+                        "<link href=""/shared/kendo/kendo.office365.min.css"" rel=""stylesheet"" />", head)
+        Assert.Contains("read:{ url:'/handlers/datasource.ashx' }", head)
+        Assert.Contains("$('#div_tree').kendoTreeView(", head)
+        For Each file As String In {"/scripts/jquery.js", "/scripts/kendo.all.min.js", "/shared/kendo/kendo.common.min.css", "/shared/kendo/kendo.office365.min.css"}
+            Assert.Equal(HttpStatusCode.OK, Client.GetAsync(Site & file).Result.StatusCode)
+        Next
     End Sub
 
     <Fact>
@@ -82,6 +94,24 @@ Public Class HelperPageTests
         Dim response As HttpResponseMessage = Post(fields)
         Assert.Equal(HttpStatusCode.InternalServerError, response.StatusCode)
         Assert.Contains("HttpRequestValidationException", response.Content.ReadAsStringAsync().Result)
+    End Sub
+
+    <Fact>
+    Public Sub TheTreeGetsTheSchemesParametersAsXml()
+        Dim response As HttpResponseMessage = Client.GetAsync(Site & "/handlers/datasource.ashx").Result
+        Assert.Equal("text/xml", response.Content.Headers.ContentType.MediaType)
+        Dim body As String = response.Content.ReadAsStringAsync().Result
+        Dim tree As XElement = XElement.Parse(body)
+
+        ' One element a path segment; Title and Readme share Branding.
+        Assert.Equal("Params", tree.Name.LocalName)
+        Assert.Equal({"Branding/Title", "Branding/Readme", "Telephony/NewDialingRules", "Support/Url"},
+                     tree.Elements().SelectMany(Function(p) p.Elements().Select(Function(c) p.Name.LocalName & "/" & c.Name.LocalName)))
+        Assert.Contains("<Title>Smith &amp; Sons &lt;Home&gt;</Title>", body)
+        Assert.Equal("true", tree.<Telephony>.<NewDialingRules>.@isBase64)
+        Assert.Equal("<?xml version=""1.0""?><rules><rule prefix=""00"" /></rules>",
+                     Text.Encoding.UTF8.GetString(Convert.FromBase64String(tree.<Telephony>.<NewDialingRules>.Value)))
+        Assert.Contains("<Readme><![CDATA[Welcome to the <b>new</b> setup.]]></Readme>", body)
     End Sub
 
 End Class
