@@ -10,5 +10,5 @@ trap 'kill $(jobs -p) 2>/dev/null' EXIT
 fastcgi-mono-server4 --applications=/:"$PWD/src" --socket=tcp:127.0.0.1:9000 > .run/mono.log 2>&1 &
 nginx -p "$PWD/.run/" -c "$PWD/nginx.conf" &
 url=http://127.0.0.1:8080/_dev/helper001.aspx
-until curl -sf -o /dev/null --max-time 60 $url; do sleep 1; done
+curl -sf -o /dev/null --retry 90 --retry-connrefused --retry-delay 1 $url
 if [ "$1" = test ]; then dotnet test tests; else echo "$url"; wait; fi
