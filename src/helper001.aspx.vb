@@ -139,14 +139,14 @@ Partial Class _dev_helper001
 
                 If (currPath > "") Then
 
-                    currPath = "Params" + currPath
+                    currPath = "Params/" + currPath.TrimStart("/"c)
 
                     If (Params(i) = "NewDialingRules") Then
                         remarks = "zwerkodzi kawal psalmu v1 prawidlowo w ibscie..."
                     End If
 
-                    ' If a segment is not a valid XPath step or element name, the exception is
-                    ' swallowed and currNode stays at the previous level.
+                    ' If a segment is not a valid XPath step or element name, the exception goes on
+                    ' to the caller, so no value lands on the previous level.
                     Try
                         Dim cn As XmlNode = doc.SelectSingleNode(currPath)
 
@@ -161,7 +161,7 @@ Partial Class _dev_helper001
                         End If
 
                     Catch ex As Exception
-
+                        Throw
                     End Try
 
                 End If

@@ -105,6 +105,7 @@ Public Class HelperPageTests
 
         ' One element a path segment; Title and Readme share Branding.
         Assert.Equal("Params", tree.Name.LocalName)
+        Assert.Equal({"Branding", "Telephony", "Support"}, tree.Elements().Select(Function(p) p.Name.LocalName))
         Assert.Equal({"Branding/Title", "Branding/Readme", "Telephony/NewDialingRules", "Support/Url"},
                      tree.Elements().SelectMany(Function(p) p.Elements().Select(Function(c) p.Name.LocalName & "/" & c.Name.LocalName)))
         Assert.Contains("<Title>Smith &amp; Sons &lt;Home&gt;</Title>", body)
