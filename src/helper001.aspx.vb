@@ -11,8 +11,7 @@ Partial Class _dev_helper001
     Private Sub _dev_helper001_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init
 
         With dd_RequestType
-            Dim dataSource As List(Of HelpersObnorelPublic.Structures.Enumm) = HelpersObnorelPublic.Converts.EnumToGeneric(GetType(AutoprovLibs.v2017.Cloud.Enums.RequestType), False)
-            .DataSource = dataSource
+            .DataSource = HelpersObnorelPublic.Converts.EnumToGeneric(GetType(AutoprovLibs.v2017.Cloud.Enums.RequestType), False)
             ' The bound property names must match those of Enumm; the selected value is the enum's
             ' numeric value, which is read back with CInt when the link is built.
             .DataTextField = "name"

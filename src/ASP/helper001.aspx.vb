@@ -97,7 +97,7 @@ Namespace ASP
             parser.AddParsedSubObject(div_tree)
 
             ' Opens the first row and its value cell. Each RowLiteral after this closes the row
-            ' before it, and the literal at 136 closes the last one.
+            ' before it, and the literal after the check box closes the last one.
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "    " & vbCrLf & "        <div class=""div_attributes"">" & vbCrLf & "            <div><div>RequestType</div><div>"))
 
             dd_RequestType = New DropDownList()
